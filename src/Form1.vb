@@ -48,6 +48,7 @@ STOP1:
             MsgBox("既に初期化されています。", MB_TOPMOST Or MsgBoxStyle.MsgBoxSetForeground, "Voice Rep 3")
             Exit Sub
         End If
+        RKey1.Close()
 
         'VoiceRep3全体のキーを取得
         Dim RKey2 As RegistryKey
@@ -64,6 +65,7 @@ STOP1:
         End
 
 STOP1:
+        If RKey2 IsNot Nothing Then RKey2.Close()
         MsgBox("初期化できませんでした。" & vbCrLf & "管理者権限で実行してください。", MB_TOPMOST Or MsgBoxStyle.MsgBoxSetForeground, "Voice Rep 3")
         End
 
